@@ -56,9 +56,7 @@ Public Module ApiStub
             End Using
             Dim result As JObject = JObject.Parse(body)
             If FindSample(data, CStr(result("sample_id"))) Is Nothing Then Return Failure("Unknown sample")
-            SyncLock data
-                File.AppendAllText(resultsFile, result.ToString(Newtonsoft.Json.Formatting.None) & Environment.NewLine)
-            End SyncLock
+            File.AppendAllText(resultsFile, result.ToString(Newtonsoft.Json.Formatting.None) & Environment.NewLine)
             Return New JObject(New JProperty("status", "success"), New JProperty("message", "Result saved"))
         End If
         status = 404
