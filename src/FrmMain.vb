@@ -774,9 +774,9 @@ Public Class FrmMain
             AddGridRow("API Reply", descr & " → " & If(resp = "", "(empty)", resp))
             Call SaveXNLOG("[API POST] " & body & " => " & resp)
 
-            ' A reply counts as refused only when it contains the exact text "status":"error",
-            ' compared case-insensitively.
-            If resp.IndexOf("""status"":""error""", StringComparison.OrdinalIgnoreCase) >= 0 Then
+            ' A reply counts as refused when it holds "status":"error", compared case-insensitively
+            ' and with or without spaces around the colon.
+            If Regex.IsMatch(resp, """status""\s*:\s*""error""", RegexOptions.IgnoreCase) Then
                 ' the API refused the result - keep it for a later upload
                 Call SaveUploadPending(body)
             End If

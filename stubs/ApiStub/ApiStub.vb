@@ -26,7 +26,7 @@ Public Module ApiStub
                 reply = Failure(ex.Message)
             End Try
             Console.WriteLine(ctx.Request.HttpMethod & " " & ctx.Request.Url.PathAndQuery & " => " & status)
-            Dim bytes() As Byte = Encoding.UTF8.GetBytes(reply.ToString(Newtonsoft.Json.Formatting.None))
+            Dim bytes() As Byte = Encoding.UTF8.GetBytes(reply.ToString())
             ctx.Response.StatusCode = status
             ctx.Response.ContentType = "application/json"
             ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
