@@ -101,7 +101,7 @@ Public Class FrmMain
 
         Dim localIp As IPAddress = Nothing
         Dim port As Integer
-        If Not IPAddress.TryParse(My.Settings.sysmex_ip, localIp) OrElse Not Integer.TryParse(My.Settings.sysmex_port.ToString, port) Then
+        If Not IPAddress.TryParse(My.Settings.sysmex_ip, localIp) OrElse Not Integer.TryParse(My.Settings.sysmex_port.ToString, port) OrElse port < IPEndPoint.MinPort OrElse port > IPEndPoint.MaxPort Then
             SetStatus("Invalid listener IP/port in settings", Color.Red)
             Exit Sub
         End If
