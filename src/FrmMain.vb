@@ -308,7 +308,7 @@ Public Class FrmMain
                     ' An ORU whose MSH-16 holds anything other than empty or "0" is acknowledged
                     ' but its results are not uploaded.
                     If MSH16 = "" OrElse MSH16 = "0" Then
-                        updateAQ1200(lines)
+                        HandleAQResults(lines)
                     End If
 
                 Case "ACK"      ' Acknowledgement to us
@@ -365,11 +365,11 @@ Public Class FrmMain
         ' QRD-1 holds the query time: use it when it is a full 14-digit
         ' timestamp, otherwise the current time less one minute
         Dim tsRequested As String = ""
-        Dim id7 As String = If(qrd Is Nothing, "", Part_arr(qrd.Split("|"), 1))
+        Dim queryTime As String = If(qrd Is Nothing, "", Part_arr(qrd.Split("|"), 1))
         ' Only a value of exactly 14 digits (yyyyMMddHHmmss) is echoed. Anything else, including a
         ' missing QRD, uses the current time minus one minute.
-        If id7.Length = 14 AndAlso id7.All(AddressOf Char.IsDigit) Then
-            tsRequested = id7
+        If queryTime.Length = 14 AndAlso queryTime.All(AddressOf Char.IsDigit) Then
+            tsRequested = queryTime
         Else
             tsRequested = Format(Now.AddMinutes(-1), "yyyyMMddHHmmss")
         End If
@@ -382,14 +382,14 @@ Public Class FrmMain
 
         ' Index 8 is QRD-8. An empty value means the analyzer asked by sample number or time range
         ' instead of by ID.
-        Dim select7 As String = Part_arr(qrd.Split("|"), 8)     ' the request sample ID
+        Dim sampleId As String = Part_arr(qrd.Split("|"), 8)     ' the request sample ID
         Dim dsrBody As String = ""
-        If select7 <> "" Then
+        If sampleId <> "" Then
             Dim sw As Stopwatch = Stopwatch.StartNew
-            dsrBody = BuildAQDsrBody(select7, tsRequested)
+            dsrBody = BuildAQDsrBody(sampleId, tsRequested)
             sw.Stop()
-            Call SaveXNLOG("[LOOKUP] " & select7 & " " & sw.ElapsedMilliseconds & " ms")
-            AddGridRow("Info", select7 & ": order lookup took " & sw.ElapsedMilliseconds & " ms")
+            Call SaveXNLOG("[LOOKUP] " & sampleId & " " & sw.ElapsedMilliseconds & " ms")
+            AddGridRow("Info", sampleId & ": order lookup took " & sw.ElapsedMilliseconds & " ms")
         Else
             ' a query without a sample ID (sample-number / time-range query)
             ' is not supported
@@ -446,12 +446,12 @@ Public Class FrmMain
         ' (each "|" becomes "\F\").
         If ptName.Length > 32 Then ptName = ptName.Substring(0, 32)
         Dim sex As String = MapSex(Part_arr(parts, 3))
-        Dim agenum As Long = 0
-        Long.TryParse(DigitsOnly(Part_arr(parts, 5)), agenum)
+        Dim sampleNum As Long = 0
+        Long.TryParse(DigitsOnly(Part_arr(parts, 5)), sampleNum)
         ' The value comes from the digits of the returned sample ID: "S0123456" gives 123456 Mod
         ' 10000 = 3456, "20000" gives 0, raised to 1, and an ID with no digits leaves the field
         ' empty.
-        Dim seqNo As String = If(agenum > 0, Math.Max(1, agenum Mod 10000).ToString(), "")
+        Dim seqNo As String = If(sampleNum > 0, Math.Max(1, sampleNum Mod 10000).ToString(), "")
 
         ' field values (positions 1..28)
         Dim f(28) As String
@@ -513,12 +513,12 @@ Public Class FrmMain
     ' unsolicited result report (ORU): the sample ID comes from OBR-2, falling
     ' back to PID-2 and then PID-3; every OBX value is uploaded through the API
 
-    Private Sub updateAQ1200(ByVal segs() As String)
+    Private Sub HandleAQResults(ByVal segs() As String)
         Dim idstr As String = ""
         Dim testtime As DateTime = Now
         Dim pid2 As String = ""        ' PID-2 patient ID - carries the sample ID
         Dim pid3 As String = ""        ' PID-3 patient identifier list
-        Dim msh16 As String = ""       ' PID-5 patient name, used in messages
+        Dim patientName As String = "" ' PID-5 patient name, used in messages
         Dim skippedRows As Integer = 0   ' OBX values found without a sample ID
 
         ' idstr carries over from the latest OBR, so each OBX is filed under the sample ID of the
@@ -532,7 +532,7 @@ Public Class FrmMain
                 Case "PID"
                     pid2 = Part_arr(arr, 2)                  ' patient ID - carries the sample ID
                     pid3 = Part_arr(arr, 3)                 ' pid3
-                    msh16 = Part_arr(arr, 5)
+                    patientName = Part_arr(arr, 5)
                 Case "OBR"
                     Dim via As String = "barcode"                      ' for logging of the ID used
                     idstr = Part_arr(arr, 2)            ' barcode
@@ -548,9 +548,9 @@ Public Class FrmMain
                     ' returns the current time.
                     testtime = HL7ToDate(DigitsOnly(Part_arr(arr, 7)))
                     If idstr = "" Then
-                        AddGridRow("Warning", "No sample ID for '" & msh16 & "' (position " & Part_arr(arr, 10) & ") – results NOT saved. Register the sample with its GarnoNex barcode.")
+                        AddGridRow("Warning", "No sample ID for '" & patientName & "' (position " & Part_arr(arr, 10) & ") – results NOT saved. Register the sample with its GarnoNex barcode.")
                     ElseIf via <> "barcode" Then
-                        LogXN("Result for '" & msh16 & "' saved under " & via & " " & idstr)
+                        LogXN("Result for '" & patientName & "' saved under " & via & " " & idstr)
                     End If
 
                 Case "OBX"                                      ' result data from analyzer OBX entry
@@ -572,13 +572,13 @@ Public Class FrmMain
             End Select
 
             Catch ex As Exception
-                LogXN("updateAQ1200 [" & idstr & "] " & line.Substring(0, Math.Min(line.Length, 60)) & ": " & ex.Message)
+                LogXN("HandleAQResults [" & idstr & "] " & line.Substring(0, Math.Min(line.Length, 60)) & ": " & ex.Message)
             End Try
 
         Next
         ' one note for the whole set
         If skippedRows > 0 Then
-            LogXN("Result for '" & msh16 & "': " & skippedRows & " item(s) skipped, no sample ID")
+            LogXN("Result for '" & patientName & "': " & skippedRows & " item(s) skipped, no sample ID")
         End If
     End Sub
     ' header for a message this system sends to the analyzer, with MSH-16 echoed
@@ -730,13 +730,13 @@ Public Class FrmMain
             ' The field order here must match the indexes read in BuildAQDsrBody: 0 patient id, 1
             ' name, 2 age, 3 sex, 4 testcode, 5 sample ID.
             Return String.Join("|", New String() {JVal(jo, "Patient_id"), JVal(jo, "Patient_Name"), JVal(jo, "Patient_Age"), JVal(jo, "Patient_Sex"), testcode, If(returnedSampleId = "", Sampleid, returnedSampleId)})
-        Catch ex2 As System.Net.WebException
-            Dim ErrorBody As String = ReadErrorBody(ex2)
-            AddGridRow("API Error", Sampleid & " query (" & ex2.Message & ")" & If(ErrorBody <> "", " → " & ErrorBody, ""))
-            Call SaveXNLOG("[API GET ERROR] " & Sampleid & " => " & ex2.Message & " " & ErrorBody)
-        Catch ex3 As Exception
-            AddGridRow("API Error", Sampleid & " query (" & ex3.Message & ")")
-            Call SaveXNLOG("[API GET ERROR] " & Sampleid & " => " & ex3.Message)
+        Catch ex As System.Net.WebException
+            Dim ErrorBody As String = ReadErrorBody(ex)
+            AddGridRow("API Error", Sampleid & " query (" & ex.Message & ")" & If(ErrorBody <> "", " → " & ErrorBody, ""))
+            Call SaveXNLOG("[API GET ERROR] " & Sampleid & " => " & ex.Message & " " & ErrorBody)
+        Catch ex As Exception
+            AddGridRow("API Error", Sampleid & " query (" & ex.Message & ")")
+            Call SaveXNLOG("[API GET ERROR] " & Sampleid & " => " & ex.Message)
         End Try
         Return ""
     End Function
@@ -781,11 +781,11 @@ Public Class FrmMain
                 Call SaveUploadPending(body)
             End If
 
-        Catch ex2 As System.Net.WebException
-            Dim ErrorBody As String = ReadErrorBody(ex2)
+        Catch ex As System.Net.WebException
+            Dim ErrorBody As String = ReadErrorBody(ex)
             Call SaveUploadPending(body)
-            AddGridRow("API Error", descr & " (" & ex2.Message & ")" & If(ErrorBody <> "", " → " & ErrorBody, ""))
-            Call SaveXNLOG("[API POST ERROR] " & body & " => " & ex2.Message & " " & ErrorBody)
+            AddGridRow("API Error", descr & " (" & ex.Message & ")" & If(ErrorBody <> "", " → " & ErrorBody, ""))
+            Call SaveXNLOG("[API POST ERROR] " & body & " => " & ex.Message & " " & ErrorBody)
 
         Catch ex As Exception
             Call SaveUploadPending(body)
