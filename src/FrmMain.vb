@@ -243,7 +243,7 @@ Public Class FrmMain
                     ' consumed.
                     Dim msgBytes() As Byte = pending.GetRange(sbPos + 1, eb - sbPos - 1).ToArray
                     pending.RemoveRange(0, consume)
-                    Dim hl7 As String = System.Text.Encoding.UTF8.GetString(msgBytes)
+                    Dim hl7 As String = Encoding.UTF8.GetString(msgBytes)
                     ShowXNTraffic("RX", hl7)
                     ' Messages are handled on this reading thread, so while an API lookup or
                     ' upload runs, no further bytes are read from this analyzer and they wait in
@@ -339,7 +339,7 @@ Public Class FrmMain
             ' in AQReplyMsh, whereas SendFrame encodes as UTF-8.
             If Not one.EndsWith(vbCr) Then one &= vbCr
             bytes.Add(MLLP_SB)
-            bytes.AddRange(System.Text.Encoding.ASCII.GetBytes(one))
+            bytes.AddRange(Encoding.ASCII.GetBytes(one))
             bytes.Add(MLLP_EB)
             bytes.Add(MLLP_CR)
         Next
@@ -854,7 +854,7 @@ Public Class FrmMain
     Private Sub ShowXNTraffic(ByVal direction As String, ByVal message As String)
         ' The file log is written before the form-handle check, so traffic is logged even before
         ' the window exists.
-        SaveXNLOG((If(direction = "RX", "<--", "-->") & message))
+        SaveXNLOG(If(direction = "RX", "<--", "-->") & message)
 
         If Me.IsDisposed OrElse Not Me.IsHandleCreated Then Exit Sub        ' app not yet fully initialised
         If Me.InvokeRequired Then
